@@ -48,6 +48,7 @@ Public Class MediaResourceLauncher
                         ' The player's Tag keeps the path that Form1 deletes afterwards.
                         .WMP.Tag = whatfilename
                         .WMP.settings.volume = WMPVol
+                        .StartPosition = FormStartPosition.Manual
                         .Left = WMPLeft
                         .Top = WMPTop
                         ' Only 0 and 1 resize; any other value keeps the designer size.
