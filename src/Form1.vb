@@ -7,7 +7,7 @@ Public Class Form1
 
     Private Sub WMP_StatusChange(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WMP.StatusChange
         ' Position equals duration only at the end; Tag 1 stops this cleanup from running again.
-        If Me.Tag = 0 And WMP.URL <> "" And (WMP.Ctlcontrols.currentPosition = WMP.currentMedia.duration) Then
+        If Me.Tag = 0 AndAlso WMP.URL <> "" AndAlso (WMP.Ctlcontrols.currentPosition = WMP.currentMedia.duration) Then
             Me.Tag = 1
             WMP.Visible = False
             On Error GoTo Hell

@@ -13,23 +13,27 @@ Public Class MediaResourceLauncher
         Try
             ' Looked up with the MediaPlugin. prefix but written under the bare name in the
             ' working directory, so intro.mp4 comes from MediaPlugin.intro.mp4.
-            Dim resfile As Stream = GetEmbeddedResource("MediaPlugin." & File_Name)
-            Dim fs As FileStream = File.OpenWrite(File_Name)
-            Do
-                temp = resfile.ReadByte
-                ' ReadByte gives -1 at end of stream and 0 to 255 otherwise, so the conversion
-                ' below cannot overflow.
-                If temp = -1 Then Exit Do
-                B(0) = Convert.ToByte(temp)
-                fs.Write(B, 0, B.Length)
-            Loop
-            fs.Close()
-            fs.Dispose()
-            resfile.Close()
+            Using resfile As Stream = GetEmbeddedResource("MediaPlugin." & File_Name)
+                Using fs As FileStream = File.Create(File_Name)
+                    Do
+                        temp = resfile.ReadByte
+                        ' ReadByte gives -1 at end of stream and 0 to 255 otherwise, so the conversion
+                        ' below cannot overflow.
+                        If temp = -1 Then Exit Do
+                        B(0) = Convert.ToByte(temp)
+                        fs.Write(B, 0, B.Length)
+                    Loop
+                    fs.Close()
+                    fs.Dispose()
+                End Using
+                resfile.Close()
+            End Using
         Catch ioex As System.IO.IOException
             MsgBox("Error: " & ioex.Message, MsgBoxStyle.Critical)
+            Return False
         Catch ex As Exception
             MsgBox("Error: " & ex.Message, MsgBoxStyle.Critical)
+            Return False
         End Try
         Return True
     End Function
@@ -70,6 +74,7 @@ Public Class MediaResourceLauncher
                         ' ShowDialog blocks until Form1 hides or closes, so True is returned only
                         ' after that.
                         .ShowDialog()
+                        .Close()
                         Return True
                     End With
                 End If

@@ -57,15 +57,16 @@ Public Class LauncherTests
 
     <Fact>
     Public Sub A_double_click_stops_the_player_and_hides_the_window_early()
-        Dim window As Form = Nothing
+        Dim window As Form = Nothing, shown As AxWMPLib.AxWindowsMediaPlayer = Nothing
         Dim watch = Stopwatch.StartNew()
         Assert.True(Launch("intro.mp4", 0, HostKey, Sub(f)
                                                       window = f
-                                                      GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Player(f), {EventArgs.Empty})
+                                                      shown = Player(f)
+                                                      GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(shown, {EventArgs.Empty})
                                                   End Sub))
         Assert.True(watch.Elapsed.TotalSeconds < 1)
         Assert.False(window.Visible)
-        Assert.Equal(0, Player(window).Ctlcontrols.currentPosition)
+        Assert.Equal(0, shown.Ctlcontrols.currentPosition)
         IO.File.Delete("intro.mp4")
     End Sub
 
@@ -78,15 +79,15 @@ Public Class LauncherTests
     End Sub
 
     <Fact>
-    Public Sub A_name_the_DLL_lacks_shows_the_error_then_a_window_on_nothing()
+    Public Sub A_name_the_DLL_lacks_shows_the_error_opens_no_window_and_returns_False()
         Dim errorText As String = Nothing, opened As Boolean
-        Assert.True(Launch("missing.mp4", 0, HostKey, Sub(f)
-                                                        If TypeOf f Is Form1 Then opened = True Else errorText = Said(f)
-                                                        f.Close()
-                                                    End Sub))
+        Assert.False(Launch("missing.mp4", 0, HostKey, Sub(f)
+                                                         If TypeOf f Is Form1 Then opened = True Else errorText = Said(f)
+                                                         f.Close()
+                                                     End Sub))
         Assert.StartsWith("Error: ", errorText)
-        Assert.True(opened)
-        Assert.False(IO.File.Exists("missing.mp4"))
+        Assert.False(opened)
+        IO.File.Delete("missing.mp4")
     End Sub
 
     <Fact>

@@ -1,6 +1,7 @@
 ' Stand-in for the Windows Media Player ActiveX control, a renderer that can't be had here.
 ' It shows and sounds nothing: it reads the clip's real length with TagLibSharp and keeps
-' time for it on a WinForms Timer, raising StatusChange when playback starts and when it ends.
+' time for it on a WinForms Timer, raising StatusChange when the URL is set, when playback starts
+' and when it ends.
 Public Class AxWindowsMediaPlayer
     Inherits Control
     Implements ComponentModel.ISupportInitialize
@@ -10,7 +11,7 @@ Public Class AxWindowsMediaPlayer
 
     Public Property OcxState As AxHost.State
     Public ReadOnly Property Ctlcontrols As New WMPControls
-    Public ReadOnly Property currentMedia As New WMPMedia
+    Private ReadOnly Media As New WMPMedia
     Public ReadOnly Property settings As New WMPSettings
     Private _URL As String = ""
     Private Starting As Boolean
@@ -19,6 +20,13 @@ Public Class AxWindowsMediaPlayer
     Public Sub New()
         AddHandler Ctlcontrols.Clock.Tick, AddressOf Clock_Tick
     End Sub
+
+    ' Nothing while no media is loaded, as after the URL is cleared.
+    Public ReadOnly Property currentMedia As WMPMedia
+        Get
+            Return If(_URL = "", Nothing, Media)
+        End Get
+    End Property
 
     ''' <summary>
     ''' Setting a file's path plays it; a file that can't be read plays nothing. "" stops.
@@ -30,15 +38,16 @@ Public Class AxWindowsMediaPlayer
         Set(ByVal value As String)
             Ctlcontrols.stop()
             _URL = value
-            currentMedia.duration = 0
+            Media.duration = 0
             Try
                 Using clip = TagLib.File.Create(value)
-                    currentMedia.duration = clip.Properties.Duration.TotalSeconds
+                    Media.duration = clip.Properties.Duration.TotalSeconds
                 End Using
             Catch ex As Exception
             End Try
-            Starting = currentMedia.duration > 0
+            Starting = Media.duration > 0
             Ctlcontrols.Clock.Enabled = Starting
+            RaiseEvent StatusChange(Me, EventArgs.Empty)
         End Set
     End Property
 
@@ -48,8 +57,8 @@ Public Class AxWindowsMediaPlayer
             Starting = False
             Watch.Restart()
         Else
-            Ctlcontrols.currentPosition = Math.Min(Watch.Elapsed.TotalSeconds, currentMedia.duration)
-            If Ctlcontrols.currentPosition < currentMedia.duration Then Return
+            Ctlcontrols.currentPosition = Math.Min(Watch.Elapsed.TotalSeconds, Media.duration)
+            If Ctlcontrols.currentPosition < Media.duration Then Return
             Ctlcontrols.Clock.Stop()
         End If
         RaiseEvent StatusChange(Me, EventArgs.Empty)
