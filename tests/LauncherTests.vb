@@ -67,7 +67,6 @@ Public Class LauncherTests
         Assert.True(watch.Elapsed.TotalSeconds < 1)
         Assert.False(window.Visible)
         Assert.Equal(0, shown.Ctlcontrols.currentPosition)
-        IO.File.Delete("intro.mp4")
     End Sub
 
     <Fact>
