@@ -3,8 +3,7 @@ Imports System.Reflection
 Public Class MediaResourceLauncher
 
     Private Function GetEmbeddedResource(ByVal strname As String) As IO.Stream
-        Dim resfile As Stream = Assembly.GetExecutingAssembly().GetManifestResourceStream(strname)
-        Return resfile
+        Return Assembly.GetExecutingAssembly().GetManifestResourceStream(strname)
     End Function
 
     Private Function WriteResourceFile(ByVal File_Name As String) As Boolean
