@@ -7,20 +7,20 @@ Public Class MediaResourceLauncher
     End Function
 
     Private Function WriteResourceFile(ByVal File_Name As String) As Boolean
-        Dim B(0) As Byte
-        Dim temp As Integer
+        Dim buffer(0) As Byte
+        Dim nextByte As Integer
         Try
             ' Looked up with the MediaPlugin. prefix but written under the bare name in the
             ' working directory, so intro.mp4 comes from MediaPlugin.intro.mp4.
             Using resfile As Stream = GetEmbeddedResource("MediaPlugin." & File_Name)
                 Using fs As FileStream = File.Create(File_Name)
                     Do
-                        temp = resfile.ReadByte
+                        nextByte = resfile.ReadByte
                         ' ReadByte gives -1 at end of stream and 0 to 255 otherwise, so the conversion
                         ' below cannot overflow.
-                        If temp = -1 Then Exit Do
-                        B(0) = Convert.ToByte(temp)
-                        fs.Write(B, 0, B.Length)
+                        If nextByte = -1 Then Exit Do
+                        buffer(0) = Convert.ToByte(nextByte)
+                        fs.Write(buffer, 0, buffer.Length)
                     Loop
                     fs.Close()
                     fs.Dispose()
